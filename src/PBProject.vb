@@ -413,7 +413,7 @@ Imports PBProject.mPublic
         Try
 
             MkDir(ProjectPath)
-            MkDir(ProjectPath & "\3DSYM ")
+            MkDir(ProjectPath & "\3DSYM")
             MkDir(ProjectPath & "\DRAWINGS")
             MkDir(ProjectPath & "\SIFFILES")
 
@@ -517,7 +517,7 @@ Imports PBProject.mPublic
             Try
 
                 MkDir(FolderPathToCheck)
-                MkDir(FolderPathToCheck & "\3DSYM ")
+                MkDir(FolderPathToCheck & "\3DSYM")
                 MkDir(FolderPathToCheck & "\DRAWINGS")
                 MkDir(FolderPathToCheck & "\SIFFILES")
 
@@ -870,7 +870,7 @@ Imports PBProject.mPublic
             ' The preview is looked up in SIFFILES under the type name with a .Jpeg extension.
             Dim FileName As String = SIFFiles_Dir & "\" & sTemp & ".Jpeg"
             If File.Exists(FileName) Then
-                bmpTemp = Image.FromFile(FileName)
+                bmpTemp = Image.FromStream(New MemoryStream(File.ReadAllBytes(FileName)))
             Else
                 bmpTemp = Nothing
             End If
@@ -881,8 +881,8 @@ Imports PBProject.mPublic
 
             Else
 
-                ' Copies the image at 1:1 into a new Bitmap so the source, which Image.FromFile
-                ' keeps open on the file, can be disposed; passing an explicit size stops
+                ' Copies the image at 1:1 into a new Bitmap so the source, which Image.FromStream
+                ' keeps tied to its stream, can be disposed; passing an explicit size stops
                 ' DrawImage from rescaling by the image's resolution.
                 bmpPanelType = New Bitmap(bmpTemp.Width, bmpTemp.Height)
                 Dim grDisplay As Graphics = Graphics.FromImage(bmpPanelType)
