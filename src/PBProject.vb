@@ -747,9 +747,10 @@ Imports PBProject.mPublic
 
         End If
 
-        ' InStrRev gives the 1-based position of the last backslash: for "D:\Work\Job.prj" it is
-        ' 8, so the name is "Job.prj" and Substring(0, 7) gives "D:\Work".
-        Dim intLastPos As Integer = InStrRev(ProjectPathFolder, "\", -1)
+        ' InStrRev gives the 1-based position of the last path separator (a backslash on Windows,
+        ' a slash in the folder Mono's browser returns): for "D:\Work\Job.prj" it is 8, so the
+        ' name is "Job.prj" and Substring(0, 7) gives "D:\Work".
+        Dim intLastPos As Integer = InStrRev(ProjectPathFolder, Path.DirectorySeparatorChar, -1)
 
         Dim sProjecthName As String = Microsoft.VisualBasic.Mid(ProjectPathFolder, intLastPos + 1)
 
