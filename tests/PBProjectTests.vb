@@ -158,6 +158,31 @@ Public Class PBProjectTests
 
     End Sub
 
+    Private Function CallPrivate(ByVal Name As String, ByVal ParamArray Args() As Object) As Boolean
+
+        Return CBool(GetType(Global.PBProject.PBProject).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Control, Args))
+
+    End Function
+
+    <Fact>
+    Public Sub ProjectFolders_OpenFindsAnExistingProjectAndNewMakesItsThreeSubfolders()
+
+        Dim Loaded = LoadedProject()
+        Dim Plain = Path.Combine(Root, "Plain")
+        Directory.CreateDirectory(Plain)
+
+        Assert.True(CallPrivate("CheckTheProjectFolders", ProjectFolder))
+        Assert.False(CallPrivate("CheckTheProjectFolders", Plain))
+
+        Loaded.ProjectName = "New.prj"
+        Loaded.ProjectPath = Path.Combine(Root, "New.prj")
+
+        Assert.True(CallPrivate("CreateTheProjectFolders"))
+        Assert.Equal({"3DSYM", "DRAWINGS", "SIFFILES"}, Directory.GetDirectories(Loaded.ProjectPath).Select(Function(Folder) Path.GetFileName(Folder)).OrderBy(Function(Name) Name))
+        Assert.Equal(Loaded.ProjectPath, Comm.INI_Read("PB.ini", "Project Path", Root, ""))
+
+    End Sub
+
     <Fact>
     Public Sub Close_MakesPanelCloseTrue()
 
