@@ -303,7 +303,7 @@ Public Class PBProject
         Dim Result As Boolean
         Dim FolderToCheck As String
 
-        FolderToCheck = UCase(FolderPathToCheck.Substring((Len(FolderPathToCheck) - 4), 4))
+        FolderToCheck = UCase(Microsoft.VisualBasic.Right(FolderPathToCheck, 4))
         If FolderToCheck <> ".PRJ" Then
             Result = False
         Else
@@ -685,7 +685,7 @@ Public Class PBProject
                 Do While Not EOF(1) ' Check for end of file.
                     FileLine = LineInput(1)
                     If FileLine > "" Then
-                        If FileLine.Substring(0, 3) = "PW=" Then
+                        If Microsoft.VisualBasic.Left(FileLine, 3) = "PW=" Then
                             TBLine = Trim(FileLine.Substring(3))
                             If Not OnList(TBLine) Then
                                 .Items.Add(TBLine)

@@ -506,7 +506,7 @@ Imports PBProject.mPublic
 
         Dim sTempString As String = FolderPathToCheck
 
-        Dim sTempValue As String = UCase(sTempString.Substring(Len(sTempString) - 4, 4))
+        Dim sTempValue As String = UCase(Microsoft.VisualBasic.Right(sTempString, 4))
 
         If sTempValue <> ".PRJ" Then
 
@@ -876,6 +876,12 @@ Imports PBProject.mPublic
                 bmpTemp = Nothing
             End If
 
+            ' The previous preview is taken out of the box before it is disposed.
+            If bmpPanelType IsNot Nothing Then
+                picPanelType.Image = Nothing
+                bmpPanelType.Dispose()
+            End If
+
             If bmpTemp Is Nothing Then
 
                 bmpPanelType = Nothing
@@ -995,7 +1001,7 @@ Imports PBProject.mPublic
 
                             Dim sTempString As String = Temp
 
-                            If sTempString.Substring(0, 3) = "PW=" Then
+                            If Microsoft.VisualBasic.Left(sTempString, 3) = "PW=" Then
 
                                 Dim sTemp As String = Trim(sTempString.Substring(3))
 

@@ -107,7 +107,32 @@ Public Class PBProjectTests
         Assert.Equal("24", Loaded.LastWidthSelected)
         Assert.Equal(New Size(8, 6), Find(Of PictureBox)("picPanelType").Image.Size)
 
+        File.WriteAllLines(Path.Combine(Loaded.the3DSym_Dir, "Door.msb"), {"PW=30", "H", "PW=32"})
+
+        Assert.False(DialogShownDuring(Sub() Find(Of ListBox)("lstTypesBuilt").SelectedItem = "Door.msb"))
+        Assert.Equal({"30", "32"}, Find(Of ListBox)("lstTypeWidths").Items.Cast(Of String)())
+
     End Sub
+
+    ''' <summary>
+    ''' Runs Action with a timer that closes any message box it opens, and tells whether one opened.
+    ''' </summary>
+    Private Function DialogShownDuring(ByVal Action As Action) As Boolean
+
+        Dim Shown As Boolean
+        Using Closer As New Timer With {.Interval = 200}
+            AddHandler Closer.Tick, Sub()
+                                        For Each Dialog As Form In Application.OpenForms.Cast(Of Form)().Where(Function(Open) Open IsNot Host).ToArray()
+                                            Shown = True
+                                            Dialog.Close()
+                                        Next
+                                    End Sub
+            Closer.Start()
+            Action()
+        End Using
+        Return Shown
+
+    End Function
 
     <Fact>
     Public Sub UpdateUIAndRestorPanelTypeList_SelectTheNamedType()
@@ -173,6 +198,7 @@ Public Class PBProjectTests
 
         Assert.True(CallPrivate("CheckTheProjectFolders", ProjectFolder))
         Assert.False(CallPrivate("CheckTheProjectFolders", Plain))
+        Assert.False(CallPrivate("CheckTheProjectFolders", Path.GetPathRoot(Root)))
 
         Loaded.ProjectName = "New.prj"
         Loaded.ProjectPath = Path.Combine(Root, "New.prj")
