@@ -504,9 +504,7 @@ Imports PBProject.mPublic
     ''' </summary>
     Private Function CheckTheProjectFolders(ByRef FolderPathToCheck As String) As Boolean
 
-        Dim sTempString As String = FolderPathToCheck
-
-        Dim sTempValue As String = UCase(Microsoft.VisualBasic.Right(sTempString, 4))
+        Dim sTempValue As String = UCase(Microsoft.VisualBasic.Right(FolderPathToCheck, 4))
 
         If sTempValue <> ".PRJ" Then
 
@@ -999,11 +997,9 @@ Imports PBProject.mPublic
 
                         If Temp > "" Then
 
-                            Dim sTempString As String = Temp
+                            If Microsoft.VisualBasic.Left(Temp, 3) = "PW=" Then
 
-                            If Microsoft.VisualBasic.Left(sTempString, 3) = "PW=" Then
-
-                                Dim sTemp As String = Trim(sTempString.Substring(3))
+                                Dim sTemp As String = Trim(Temp.Substring(3))
 
                                 If OnList(sTemp) = False Then
 
