@@ -750,19 +750,19 @@ Imports PBProject.mPublic
         ' name is "Job.prj" and Substring(0, 7) gives "D:\Work".
         Dim intLastPos As Integer = InStrRev(ProjectPathFolder, Path.DirectorySeparatorChar, -1)
 
-        Dim sProjecthName As String = Microsoft.VisualBasic.Mid(ProjectPathFolder, intLastPos + 1)
+        Dim sProjectName As String = Microsoft.VisualBasic.Mid(ProjectPathFolder, intLastPos + 1)
 
         Dim sPath As String = ProjectPathFolder.Substring(0, intLastPos - 1)
 
         Msgval = MsgBox("The selected Project Location  =  " & sPath & Chr(13) & _
-                        "The selected Project Name      =  " & sProjecthName & Chr(13) & Chr(13) & _
+                        "The selected Project Name      =  " & sProjectName & Chr(13) & Chr(13) & _
                         "Open this project ?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "  Verify Information")
 
         ' Only Yes changes the project; ClearAll and the listing below run either way, using
         ' whichever project is current.
         If Msgval = MsgBoxResult.Yes Then
 
-            ProjectName = sProjecthName
+            ProjectName = sProjectName
 
             ProjectPath = sPath & "\" & ProjectName
 
