@@ -419,7 +419,7 @@ Imports PBProject.mPublic
 
         Catch ex As Exception When Err.Number = 75
 
-            MsgBox("The Project  """ & ProjectName & """  already exist." & Chr(13) & Chr(13) & _
+            MsgBox("The Project  """ & ProjectName & """  already exist." & vbCr & vbCr & _
             "Please pick a location to place your new project that does not already contain a project, or select a different project name.", MsgBoxStyle.Exclamation, "  Invalid Project Location")
 
             ProjectName = ""
@@ -429,9 +429,9 @@ Imports PBProject.mPublic
         Catch ex As Exception
 
             ' Any other failure is reported with its number and text, and creation stops.
-            MsgBox(Err.Source & " caused an error while trying to create your project." & Chr(13) & Chr(13) & _
-            "Error Number  =  " & Err.Number & Chr(13) & _
-            "Error Description  =  " & Err.Description & Chr(13) & Chr(13) & _
+            MsgBox(Err.Source & " caused an error while trying to create your project." & vbCr & vbCr & _
+            "Error Number  =  " & Err.Number & vbCr & _
+            "Error Description  =  " & Err.Description & vbCr & vbCr & _
             "Would you like to try to continue create the project?", MsgBoxStyle.Information)
 
             Return False
@@ -609,7 +609,7 @@ Imports PBProject.mPublic
 
         Try
 
-            ProjectPathFolder = BrowseForProjectFolder("Please select a folder to put new project in :" & Chr(13) & "(Folder should NOT end with "".PRJ"" )", myDocument)
+            ProjectPathFolder = BrowseForProjectFolder("Please select a folder to put new project in :" & vbCr & "(Folder should NOT end with "".PRJ"" )", myDocument)
 
             If ProjectPathFolder = "" Then
 
@@ -623,7 +623,7 @@ Imports PBProject.mPublic
 
                 If UCase(ProjectPathFolder.Substring(Math.Abs(Len(ProjectPathFolder) - 4), 4)) = ".PRJ" Then
 
-                    MsgBox("Invalid folder was selected to locate the new project in." & Chr(13) & Chr(13), MsgBoxStyle.Exclamation, "  Invalid Folder Selected")
+                    MsgBox("Invalid folder was selected to locate the new project in." & vbCr & vbCr, MsgBoxStyle.Exclamation, "  Invalid Folder Selected")
 
                     Exit Sub
 
@@ -638,8 +638,8 @@ Imports PBProject.mPublic
 
                     With frmIBox
                         If .ShowDialog("Enter Project Name", _
-                    "Please enter the name of your new project:" & Chr(13) & Chr(13) & _
-                         "(  i.e.  -  'My Project'  )" & Chr(13) & _
+                    "Please enter the name of your new project:" & vbCr & vbCr & _
+                         "(  i.e.  -  'My Project'  )" & vbCr & _
                         "* NOTE - Project name length limit = 75 characters", _
                         "MyProject", "My Project", False) = System.Windows.Forms.DialogResult.Cancel Then
 
@@ -658,8 +658,8 @@ Imports PBProject.mPublic
 
                 End While
 
-                Msgval = MsgBox("The selected Project Location  =  " & ProjectPathFolder & Chr(13) & _
-                                "The selected Project Name      =  " & sTempPath & Chr(13) & Chr(13) & _
+                Msgval = MsgBox("The selected Project Location  =  " & ProjectPathFolder & vbCr & _
+                                "The selected Project Name      =  " & sTempPath & vbCr & vbCr & _
                                 "Create this project ?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "  Verify Information")
 
                 If Msgval = MsgBoxResult.No Then
@@ -727,11 +727,11 @@ Imports PBProject.mPublic
         ' Browsing starts in the current project when one is set, otherwise in Documents.
         If ProjectPath > "" Then
 
-            ProjectPathFolder = BrowseForProjectFolder("Please locate project folder to open :" & Chr(13) & "( Project folder name should end with "".PRJ"" )", ProjectPath)
+            ProjectPathFolder = BrowseForProjectFolder("Please locate project folder to open :" & vbCr & "( Project folder name should end with "".PRJ"" )", ProjectPath)
 
         Else
 
-            ProjectPathFolder = BrowseForProjectFolder("Please locate project folder to open :" & Chr(13) & "( Project folder name should end with "".PRJ"" )", myDocument)
+            ProjectPathFolder = BrowseForProjectFolder("Please locate project folder to open :" & vbCr & "( Project folder name should end with "".PRJ"" )", myDocument)
 
         End If
 
@@ -754,8 +754,8 @@ Imports PBProject.mPublic
 
         Dim sPath As String = ProjectPathFolder.Substring(0, intLastPos - 1)
 
-        Msgval = MsgBox("The selected Project Location  =  " & sPath & Chr(13) & _
-                        "The selected Project Name      =  " & sProjectName & Chr(13) & Chr(13) & _
+        Msgval = MsgBox("The selected Project Location  =  " & sPath & vbCr & _
+                        "The selected Project Name      =  " & sProjectName & vbCr & vbCr & _
                         "Open this project ?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "  Verify Information")
 
         ' Only Yes changes the project; ClearAll and the listing below run either way, using
@@ -1025,7 +1025,7 @@ Imports PBProject.mPublic
             Catch ex As Exception
 
                 ' A read error is shown in a message box and the method returns normally.
-                MsgBox(ex.Message & Chr(13) & ex.ToString, MsgBoxStyle.Critical, "ProjectPanel - Error")
+                MsgBox(ex.Message & vbCr & ex.ToString, MsgBoxStyle.Critical, "ProjectPanel - Error")
 
             End Try
 
